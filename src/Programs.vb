@@ -165,7 +165,7 @@ Public Class Programs
                                             ElseIf shortcuts IsNot Nothing AndAlso Directory.Exists(shortcuts.WorkingDirectory) Then
                                                 items(1) = shortcuts.WorkingDirectory
 
-                                            ElseIf shortcuts IsNot Nothing AndAlso Directory.Exists(shortcuts.Path) Then
+                                            ElseIf shortcuts IsNot Nothing AndAlso File.Exists(shortcuts.Path) Then
                                                 items(1) = Path.GetDirectoryName(shortcuts.Path)
 
 
