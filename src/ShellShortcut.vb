@@ -40,10 +40,11 @@ Public Class ShellShortcut
         End If
 
         ' The strings follow in this order, each led by its count of characters.
+        Dim unicode As Boolean = (flags And IsUnicode) <> 0
         For Each part In {HasName, HasRelativePath, HasWorkingDir, HasArguments, HasIconLocation}
             If (flags And part) <> 0 Then
-                Dim length As Integer = BitConverter.ToUInt16(data, pos) * If((flags And IsUnicode) <> 0, 2, 1)
-                Dim text As String = If((flags And IsUnicode) <> 0, Encoding.Unicode, Encoding.Default).GetString(data, pos + 2, length)
+                Dim length As Integer = BitConverter.ToUInt16(data, pos) * If(unicode, 2, 1)
+                Dim text As String = If(unicode, Encoding.Unicode, Encoding.Default).GetString(data, pos + 2, length)
                 pos += 2 + length
                 If part = HasWorkingDir Then _WorkingDirectory = text
                 If part = HasIconLocation Then _IconPath = text
