@@ -159,8 +159,8 @@ Public Class Programs
                                             ElseIf sk_name.ToLower.EndsWith(".sdb") Then
                                                 items(1) = New FileInfo(items(10).Replace(Environment.ExpandEnvironmentVariables("%windir%\system32\sdbinst.exe -u "), String.Empty).Trim(""""c)).Directory.FullName
 
-                                            ElseIf File.Exists(items(10).Trim(""""c).Substring(0, items(10).Trim(""""c).IndexOf(".exe")) & ".exe") Then
-                                                items(1) = New FileInfo(items(10).Trim(""""c).Substring(0, items(10).Trim(""""c).IndexOf(".exe")) & ".exe").Directory.FullName
+                                            ElseIf items(10).Trim(""""c).IndexOf(".exe", StringComparison.OrdinalIgnoreCase) >= 0 AndAlso File.Exists(items(10).Trim(""""c).Substring(0, items(10).Trim(""""c).IndexOf(".exe", StringComparison.OrdinalIgnoreCase) + 4)) Then
+                                                items(1) = New FileInfo(items(10).Trim(""""c).Substring(0, items(10).Trim(""""c).IndexOf(".exe", StringComparison.OrdinalIgnoreCase) + 4)).Directory.FullName
 
                                             ElseIf shortcuts IsNot Nothing AndAlso Directory.Exists(shortcuts.WorkingDirectory) Then
                                                 items(1) = shortcuts.WorkingDirectory
@@ -342,6 +342,7 @@ Public Class Programs
                             End If
                         End If
                     End If
+                    sub_key.Close()
                 End If
             Next
         Catch ex As Exception
@@ -539,7 +540,9 @@ Public Class Programs
             For i As Byte = 0 To 4
                 If reg64Keys(i) IsNot Nothing AndAlso reg64Keys(i).GetSubKeyNames().Length > 0 Then
                     For Each strID In reg64Keys(i).GetSubKeyNames()
-                        icoPath = reg64Keys(i).OpenSubKey(strID).GetValue("ProductIcon", "")
+                        Using product As RegistryKey = reg64Keys(i).OpenSubKey(strID)
+                            icoPath = product.GetValue("ProductIcon", "")
+                        End Using
 
                         ' Matches on the icon path containing the product code, not on the subkey
                         ' name.
@@ -549,6 +552,10 @@ Public Class Programs
             Next
         Catch ex As Exception
 
+        Finally
+            For Each key In reg64Keys
+                key?.Close()
+            Next
         End Try
 
         Return ""

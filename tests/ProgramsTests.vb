@@ -38,6 +38,9 @@ Public Class ProgramsTests
         AddEntry(Registry.LocalMachine, UninstallKey, "temp", "DisplayName", "Temporaire",
                  "InstallLocation", "C:\Users\a\AppData\Local\Temp\setup", "Inno Setup: App Path", inno, "UninstallString", "/nowhere/u.exe")
         AddEntry(Registry.LocalMachine, UninstallKey, "command", "DisplayName", "Commande", "UninstallString", """" & uninstaller & """")
+        Dim upperCase As String = Path.Combine(NewFolder("upper"), "UNINS000.EXE")
+        File.WriteAllText(upperCase, "")
+        AddEntry(Registry.LocalMachine, UninstallKey, "upper", "DisplayName", "Majuscules", "UninstallString", """" & upperCase & """ /SILENT")
 
         Scan()
 
@@ -45,6 +48,7 @@ Public Class ProgramsTests
         Assert.Equal(New DirectoryInfo(sized).LastWriteTime.ToString("dd/MM/yyyy"), Row("Sans taille")(3))
         Assert.Equal(inno, Row("Temporaire")(1))
         Assert.Equal(Path.GetDirectoryName(uninstaller), Row("Commande")(1))
+        Assert.Equal(Path.GetDirectoryName(upperCase), Row("Majuscules")(1))
     End Sub
 
     <Fact>
@@ -57,6 +61,7 @@ Public Class ProgramsTests
         WriteShortcut(Path.Combine(links, "Editeur.lnk"), target, "")
         WriteShortcut(Path.Combine(links, "Installer.lnk"), "", working)
         AddEntry(Registry.LocalMachine, UninstallKey, "outil", "DisplayName", "Outil Pro", "UninstallString", "/nowhere/u.exe")
+        AddEntry(Registry.LocalMachine, UninstallKey, "script", "DisplayName", "Outil Script", "UninstallString", "/nowhere/u.cmd")
         AddEntry(Registry.LocalMachine, UninstallKey, "editeur", "DisplayName", "Editeur Texte", "UninstallString", "/nowhere/u.exe", "Publisher", "P")
         AddEntry(Registry.LocalMachine, UninstallKey, "installer", "DisplayName", "Installer Studio", "UninstallString", "/nowhere/u.exe")
 
@@ -68,6 +73,7 @@ Public Class ProgramsTests
         End Try
 
         Assert.Equal(working, Row("Outil Pro")(1))
+        Assert.Equal(working, Row("Outil Script")(1))
         Assert.Equal(Path.GetDirectoryName(target), Row("Editeur Texte")(1))
         Assert.Equal("", Row("Installer Studio")(1))
     End Sub
