@@ -1,7 +1,7 @@
 Public Class ListViewEx
     Inherits ListView
 
-    Private m_elv As Boolean = False
+    Private m_isThemeSet As Boolean = False
     Const LVM_FIRST As Int32 = &H1000 
     Const LVM_SETEXTENDEDLISTVIEWSTYLE As Int32 = (LVM_FIRST + 54) 
     Const LVS_EX_DOUBLEBUFFER As Int32 = &H10000
@@ -18,9 +18,9 @@ Public Class ListViewEx
             Case WM_PAINT 
                 ' The theme needs a window handle, so it is applied on the first paint and only
                 ' once.
-                If Not m_elv Then 
+                If Not m_isThemeSet Then 
                     SetWindowTheme() 
-                    m_elv = True 
+                    m_isThemeSet = True 
                 End If 
         End Select 
         MyBase.WndProc (m) 
