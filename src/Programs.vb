@@ -68,10 +68,10 @@ Public Class Programs
         If (m_is64bitOS) Then
 
             Try
-                Using reg64Key As RegistryKey = Registry.LocalMachine.OpenSubKey(m_uninstall6432Key)
+                Using reg6432Key As RegistryKey = Registry.LocalMachine.OpenSubKey(m_uninstall6432Key)
                     ' Inside this block Not m_is64bitOS is always False, so these entries are
                     ' labeled "x86".
-                    If reg64Key IsNot Nothing Then Me.GetItem(reg64Key, Not m_is64bitOS, lv, imgList16, imgList32)
+                    If reg6432Key IsNot Nothing Then Me.GetItem(reg6432Key, Not m_is64bitOS, lv, imgList16, imgList32)
                 End Using
             Catch ex As Exception
             End Try
@@ -533,14 +533,14 @@ Public Class Programs
     Private Function GetClassIDIconPath(classID As String) As String
         ' All five locations are searched in this order. Missing keys come back as Nothing and are
         ' skipped.
-        Dim reg64Keys As RegistryKey() = New RegistryKey() {Registry.ClassesRoot.OpenSubKey("Installer\Products"), Registry.LocalMachine.OpenSubKey("Software\Microsoft\Installer\Products"), Registry.CurrentUser.OpenSubKey("Software\Microsoft\Installer\Products"), Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\Installer\Products"), Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\Installer\Products")}
+        Dim productsKeys As RegistryKey() = New RegistryKey() {Registry.ClassesRoot.OpenSubKey("Installer\Products"), Registry.LocalMachine.OpenSubKey("Software\Microsoft\Installer\Products"), Registry.CurrentUser.OpenSubKey("Software\Microsoft\Installer\Products"), Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\Installer\Products"), Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\Installer\Products")}
         Dim icoPath As String
 
         Try
             For i As Byte = 0 To 4
-                If reg64Keys(i) IsNot Nothing AndAlso reg64Keys(i).GetSubKeyNames().Length > 0 Then
-                    For Each strID In reg64Keys(i).GetSubKeyNames()
-                        Using product As RegistryKey = reg64Keys(i).OpenSubKey(strID)
+                If productsKeys(i) IsNot Nothing AndAlso productsKeys(i).GetSubKeyNames().Length > 0 Then
+                    For Each strID In productsKeys(i).GetSubKeyNames()
+                        Using product As RegistryKey = productsKeys(i).OpenSubKey(strID)
                             icoPath = product.GetValue("ProductIcon", "")
                         End Using
 
@@ -553,7 +553,7 @@ Public Class Programs
         Catch ex As Exception
 
         Finally
-            For Each key In reg64Keys
+            For Each key In productsKeys
                 key?.Close()
             Next
         End Try
