@@ -50,17 +50,17 @@ Public Class Programs
             ' Each view has its own Try so one unreadable hive does not stop the others, and the
             ' event below is always raised. HKLM is scanned first, so on a duplicate its entry is
             ' kept.
-            Using RegistryKey As RegistryKey = Registry.LocalMachine.OpenSubKey(m_uninstallKey)
+            Using uninstallKey As RegistryKey = Registry.LocalMachine.OpenSubKey(m_uninstallKey)
                 ' The "x64" label assumes the process sees the 64-bit registry view. A 32-bit
                 ' process reading this key is redirected to Wow6432Node.
-                If RegistryKey IsNot Nothing Then Me.GetItem(RegistryKey, m_is64bitOS, lv, imgList16, imgList32)
+                If uninstallKey IsNot Nothing Then Me.GetItem(uninstallKey, m_is64bitOS, lv, imgList16, imgList32)
             End Using
         Catch ex As Exception
         End Try
 
         Try
-            Using RegistryKey As RegistryKey = Registry.CurrentUser.OpenSubKey(m_uninstallKey)
-                If RegistryKey IsNot Nothing Then Me.GetItem(RegistryKey, m_is64bitOS, lv, imgList16, imgList32)
+            Using uninstallKey As RegistryKey = Registry.CurrentUser.OpenSubKey(m_uninstallKey)
+                If uninstallKey IsNot Nothing Then Me.GetItem(uninstallKey, m_is64bitOS, lv, imgList16, imgList32)
             End Using
         Catch ex As Exception
         End Try
@@ -89,19 +89,19 @@ Public Class Programs
     Private Delegate Sub UpdateStatusDelegate(ByVal lv As ListView, items As String(), icon As Icon, filefolderDefaultIcon As Icon, imgList16 As ImageList, imgList32 As ImageList)
 #End Region
 
-    Private Sub GetItem(RegistryKey As RegistryKey, is64Program As Boolean, lv As ListViewEx, imgList16 As ImageList, imgList32 As ImageList)
+    Private Sub GetItem(uninstallKey As RegistryKey, is64Program As Boolean, lv As ListViewEx, imgList16 As ImageList, imgList32 As ImageList)
 
         Try
-            For Each sk_name In RegistryKey.GetSubKeyNames()
+            For Each sk_name In uninstallKey.GetSubKeyNames()
                 ' A missing value reads as -2, so only an explicit 1 hides the entry.
-                Dim bIsComponent As Boolean = Utils.GetDWORDValue(RegistryKey, sk_name, "SystemComponent", -2) = 1 'If null => Not a component
+                Dim bIsComponent As Boolean = Utils.GetDWORDValue(uninstallKey, sk_name, "SystemComponent", -2) = 1 'If null => Not a component
 
                 If Not bIsComponent Then
                     Dim strIconPath As String = ""
                     Dim bmpIcon As Icon = Nothing
                     Dim bmpFilefolderDefaultIcon As Icon = Nothing
                     Dim items(13) As String
-                    Dim sub_key As RegistryKey = RegistryKey.OpenSubKey(sk_name)
+                    Dim sub_key As RegistryKey = uninstallKey.OpenSubKey(sk_name)
                     If sub_key.GetValueNames().Length > 0 Then
 
                         items(0) = Utils.GetSZValue(sub_key, "DisplayName", "")
@@ -234,7 +234,7 @@ Public Class Programs
                                         items(11) = If(is64Program, "x64", "x86")
 
                                         'Reg infos
-                                        items(12) = RegistryKey.ToString()
+                                        items(12) = uninstallKey.ToString()
                                         items(13) = sk_name
 
                                         'Get icon path & icon
