@@ -131,7 +131,7 @@ Public Class Programs
                                 If (items(10) <> "") Then
 
                                     'Shortcut informations
-                                    Dim shortcuts As ShellShortcut = Nothing
+                                    Dim shortcut As ShellShortcut = Nothing
 
                                     'Install Location
                                     Try
@@ -142,7 +142,7 @@ Public Class Programs
                                         If items(1) <> "" AndAlso items(1).ToLower.Contains("appdata\local\temp\") Then items(1) = ""
 
                                         Dim strShortcutFilePath As String = GetShortcutByDisplayName(items(0))
-                                        If strShortcutFilePath <> "" Then shortcuts = New ShellShortcut(strShortcutFilePath)
+                                        If strShortcutFilePath <> "" Then shortcut = New ShellShortcut(strShortcutFilePath)
 
                                         ' Fallbacks are tried in order, and the first one that
                                         ' yields a folder wins.
@@ -162,11 +162,11 @@ Public Class Programs
                                             ElseIf items(10).Trim(""""c).IndexOf(".exe", StringComparison.OrdinalIgnoreCase) >= 0 AndAlso File.Exists(items(10).Trim(""""c).Substring(0, items(10).Trim(""""c).IndexOf(".exe", StringComparison.OrdinalIgnoreCase) + 4)) Then
                                                 items(1) = New FileInfo(items(10).Trim(""""c).Substring(0, items(10).Trim(""""c).IndexOf(".exe", StringComparison.OrdinalIgnoreCase) + 4)).Directory.FullName
 
-                                            ElseIf shortcuts IsNot Nothing AndAlso Directory.Exists(shortcuts.WorkingDirectory) Then
-                                                items(1) = shortcuts.WorkingDirectory
+                                            ElseIf shortcut IsNot Nothing AndAlso Directory.Exists(shortcut.WorkingDirectory) Then
+                                                items(1) = shortcut.WorkingDirectory
 
-                                            ElseIf shortcuts IsNot Nothing AndAlso File.Exists(shortcuts.Path) Then
-                                                items(1) = Path.GetDirectoryName(shortcuts.Path)
+                                            ElseIf shortcut IsNot Nothing AndAlso File.Exists(shortcut.Path) Then
+                                                items(1) = Path.GetDirectoryName(shortcut.Path)
 
 
                                             ElseIf Not Utils.IsGUID(sk_name) AndAlso GetAppDirectory(items(10)) <> "" Then
@@ -214,8 +214,8 @@ Public Class Programs
                                         If items(3) = "" AndAlso items(10) <> "" Then
                                             If File.Exists(items(10).Trim(""""c)) Then
                                                 Try
-                                                    Dim di As New FileInfo(items(10).Trim(""""c))
-                                                    items(3) = di.Directory.LastWriteTime.Date.ToShortDateString()
+                                                    Dim fi As New FileInfo(items(10).Trim(""""c))
+                                                    items(3) = fi.Directory.LastWriteTime.Date.ToShortDateString()
 
                                                 Catch ex As Exception
                                                 End Try
@@ -258,10 +258,10 @@ Public Class Programs
                                             ' the largest exe in the install folder.
                                             If strIconPath = "" AndAlso Utils.IsGUID(items(13)) Then strIconPath = GetClassIDIconPath(items(13))
 
-                                            If shortcuts IsNot Nothing Then
-                                                If strIconPath = "" AndAlso shortcuts.IconPath <> "" Then strIconPath = shortcuts.IconPath
+                                            If shortcut IsNot Nothing Then
+                                                If strIconPath = "" AndAlso shortcut.IconPath <> "" Then strIconPath = shortcut.IconPath
 
-                                                If strIconPath = "" AndAlso shortcuts.Path <> "" Then strIconPath = shortcuts.Path
+                                                If strIconPath = "" AndAlso shortcut.Path <> "" Then strIconPath = shortcut.Path
 
                                             End If
 
