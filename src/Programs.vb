@@ -361,8 +361,6 @@ Public Class Programs
 
             Else
                 Dim lvItem As ListViewItem = New ListViewItem(items)
-                Dim lvg32 As ListViewGroup = Nothing
-                Dim lvg64 As ListViewGroup = Nothing
 
                 ' Both lists always grow together, so one index is valid in either. Items without
                 ' both icons show image 0.
@@ -374,9 +372,8 @@ Public Class Programs
                     lvItem.ImageIndex = 0
                 End If
 
-                ' lvg32 and lvg64 are always Nothing here. SetLvGroups finds or creates the group
-                ' by name.
-                SetLvGroups(items(11), lv, lvItem, lvg32, lvg64)
+                ' SetLvGroups finds or creates the group by name.
+                SetLvGroups(items(11), lv, lvItem)
                 lv.Items.Add(lvItem)
             End If
 
@@ -385,8 +382,8 @@ Public Class Programs
         End Try
     End Sub
 
-    Private Sub SetLvGroups(arch As String, lv As ListViewEx, listViewItem As ListViewItem, lvg32 As ListViewGroup, lvg64 As ListViewGroup)
-        Dim lvg As ListViewGroup = If(arch = "x86", lvg32, lvg64)
+    Private Sub SetLvGroups(arch As String, lv As ListViewEx, listViewItem As ListViewItem)
+        Dim lvg As ListViewGroup
         ' Any label other than "x86" goes to the x64 group. The header text is also the group key,
         ' so changing it creates a new group.
         Dim group_name As String = If(arch = "x86", "Programmes x32 bits", "Programmes x64 bits")
@@ -403,7 +400,7 @@ Public Class Programs
 
     Private Function isDuplicate(DisplayName As String, InstallLocation As String) As Boolean
         ' Linear search over everything found so far.
-        Return ReturnedProgramsList.Cast(Of String())().Any(Function(f) f(0) = DisplayName AndAlso f(1) = InstallLocation)
+        Return ReturnedProgramsList.Any(Function(f) f(0) = DisplayName AndAlso f(1) = InstallLocation)
     End Function
 
     ''' <summary>
